@@ -1,4 +1,4 @@
-<%@ Page Language="VB" AutoEventWireup="false" CodeFile="UserGroupwiseDashboardSettings.aspx.vb"
+<%@ Page Language="VB" AutoEventWireup="false" CodeBehind="UserGroupwiseDashboardSettings.aspx.vb"
     Inherits="Radiology_UserGroupwiseDashboardSettings" %>
 
 <!DOCTYPE html PUBLIC "-//W3C//DTD XHTML 1.0 Transitional//EN" "http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd">
