@@ -1,8 +1,8 @@
 ' Works around two faults of Mono's System.Web that Web.config's <pages><tagMapping> maps the page's
 ' controls onto; the page itself is unchanged:
 ' - a <select runat="server"> with static options loses them on DataBind though it has no data source;
-' - Style.Remove is not written back to the style attribute, so a hidden element stays hidden.
-Imports System.Web.UI
+' - Style.Remove is not written back to the style attribute, so a hidden element stays hidden; it is
+'   written back before the view state is saved, so that it holds on the next postbacks too.
 Imports System.Web.UI.HtmlControls
 Imports System.Web.UI.WebControls
 
@@ -27,17 +27,27 @@ Public Class MonoHtmlGenericControl
         MyBase.New(tag)
     End Sub
 
-    Protected Overrides Sub RenderAttributes(writer As HtmlTextWriter)
+    Protected Overrides Sub LoadViewState(savedState As Object)
+        MyBase.LoadViewState(savedState)
+        Style.Value = CStr(ViewState("style"))
+    End Sub
+
+    Protected Overrides Sub OnPreRender(e As EventArgs)
         Attributes("style") = Style.Value
-        MyBase.RenderAttributes(writer)
+        MyBase.OnPreRender(e)
     End Sub
 End Class
 
 Public Class MonoHtmlInputButton
     Inherits HtmlInputButton
 
-    Protected Overrides Sub RenderAttributes(writer As HtmlTextWriter)
+    Protected Overrides Sub LoadViewState(savedState As Object)
+        MyBase.LoadViewState(savedState)
+        Style.Value = CStr(ViewState("style"))
+    End Sub
+
+    Protected Overrides Sub OnPreRender(e As EventArgs)
         Attributes("style") = Style.Value
-        MyBase.RenderAttributes(writer)
+        MyBase.OnPreRender(e)
     End Sub
 End Class

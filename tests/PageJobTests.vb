@@ -81,6 +81,7 @@ Public Class PageJobTests
         _page.Fields("cmbUsers") = "3"
         _page.PostBack("cmbUsers")
         Assert.Contains("ShowError('Warning','Please Select an Item to continue')", _page.PostBack("btnSave"))
+        Assert.False(_page.Hidden("divDash"))
         _page.Fields(PageClient.Row(1, "chkActive")) = "on"
         _page.Fields(PageClient.Row(1, "txtOrder")) = "first"
         Assert.Contains("ShowError('Error','Unable To Save')", _page.PostBack("btnSave"))
