@@ -5,7 +5,7 @@
         Dim user As String = Request.Form("UserName")
         If Not String.IsNullOrEmpty(user) Then
             Session("UserName") = user
-            Response.Redirect(FormsAuthentication.GetRedirectUrl(user, False))
+            Response.Redirect(If(Request.QueryString("ReturnUrl"), "~/src/UserGroupwiseDashboardSettings.aspx"))
         End If
     End Sub
 </script>
