@@ -32,7 +32,7 @@ Namespace Cylaza.Mediware.CAS.Domain
                     tran.Commit()
                     Return True
                 Catch ex As PostgresException
-                    tran.Rollback()
+                    ' Leaving the Using block uncommitted rolls the transaction back.
                     Return False
                 End Try
             End Using
