@@ -11,6 +11,15 @@
     <link href="../CSS/EMRPatientRecord.css" rel="stylesheet" type="text/css" />
     <link href="../css/NSStyle.css" rel="stylesheet" type="text/css" />
     <link href="../jqueryui/css/cupertino/jquery-ui-1.10.0.custom.css" rel="stylesheet" />
+    <script type="text/javascript">
+        function ShowError(type, text) {
+            alert(type + ': ' + text);
+        }
+        function CheckAll(chk) {
+            var boxes = document.getElementsByClassName('chkclass');
+            for (var i = 0; i < boxes.length; i++) boxes[i].checked = chk.checked;
+        }
+    </script>
 </head>
     <body>
     <form id="form1" runat="server">
@@ -120,10 +129,10 @@
                       <input type="button" id="btnReset" runat="server" value=" Reset to Default " class="NewButton"
                             style="padding: 8px;
                         height: 37px; width: 110px;display:none;" />
-                  <input type="button" id="btnSave" runat="server" value=" Save[Alt+S]  " class="NewButton"
+                  <input type="button" id="btnSave" runat="server" value=" Save[Alt+S]  " class="NewButton" accesskey="S"
                             style="padding: 8px;
                         height: 37px; width: 110px;" />        
-                                                     <input type="button" id="btnClose" runat="server" style="padding: 8px;
+                                                     <input type="button" id="btnClose" runat="server" onclick="window.close();" accesskey="O" style="padding: 8px;
                         height: 37px; width: 110px;" value="Close [Alt+O]" class="NewButton" />
                                                                                    </div>
                 </div>
