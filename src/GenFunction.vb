@@ -15,7 +15,7 @@ Namespace Cylaza.Mediware.CAS.Core
 
         ''' <summary>Runs the script in the browser once the page, or an UpdatePanel's partial postback, has loaded.</summary>
         Public Sub RunScript(page As Page, script As String, flag As Boolean)
-            ScriptManager.RegisterStartupScript(page, page.GetType(), "RunScript", script, True)
+            ScriptManager.RegisterStartupScript(page, page.GetType(), script, script, True)
         End Sub
 
         ''' <summary>Appends the message and the exception to App_Data/ErrorLog.txt.</summary>
