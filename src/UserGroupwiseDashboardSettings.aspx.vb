@@ -22,8 +22,8 @@ Partial Class Radiology_UserGroupwiseDashboardSettings
         criteria.Add("Active", "=", "Y", "")
         Dim _usergrpBLL As New UserGroupBLL
         Dim dtgrp As DataTable = _usergrpBLL.RetrieveAsDt(criteria)
-        ' Sorts groups by name. CopyToDataTable throws when no active group exists.
-        cmbUsers.DataSource = dtgrp.Select("", "GroupName").CopyToDataTable
+        ' Sorts groups by name; with no active group, only the placeholder is listed.
+        cmbUsers.DataSource = New DataView(dtgrp, "", "GroupName", DataViewRowState.CurrentRows)
         cmbUsers.DataTextField = "GroupName"
         cmbUsers.DataValueField = "GroupCode"
         cmbUsers.DataBind()
@@ -106,7 +106,7 @@ Partial Class Radiology_UserGroupwiseDashboardSettings
                 End If
             End If
         Catch ex As Exception
-            ' Errors are only logged, and the user sees no message.
+            _genFun.RunScript(Me, "ShowError('Error','Unable To Save')", False)
             _genFun.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & Web.HttpContext.Current.Request.RawUrl, ex, "", "")
         End Try
     End Sub
