@@ -137,11 +137,11 @@ Partial Class Radiology_UserGroupwiseDashboardSettings
                 For i As Integer = 0 To RptDasboard.Items.Count - 1
                     With RptDasboard
                         For j As Integer = 0 To dtGroup.Rows.Count - 1
-                            Dim _Groupkey As String = DirectCast(.Items(i).FindControl("hiddbslno"), HtmlInputHidden).Value
+                            Dim _DashboardCode As String = DirectCast(.Items(i).FindControl("hiddbslno"), HtmlInputHidden).Value
                             ' Rows are matched by the hidden serial number against DB_CODE, so
                             ' repeater order and settings order need not agree. CInt throws if
                             ' either value is not numeric.
-                            If CInt(_Groupkey) = CInt(dtGroup.Rows(j)("DB_CODE")) Then
+                            If CInt(_DashboardCode) = CInt(dtGroup.Rows(j)("DB_CODE")) Then
                                 DirectCast(.Items(i).FindControl("cmbType"), HtmlSelect).Value = CType(dtGroup.Rows(j)("GRAPHTYPE"), String)
                                 DirectCast(.Items(i).FindControl("cmbDimension"), HtmlSelect).Value = CType(dtGroup.Rows(j)("GRAPHDIMENSION"), String)
                                 DirectCast(.Items(i).FindControl("chkActive"), HtmlInputCheckBox).Checked = True
