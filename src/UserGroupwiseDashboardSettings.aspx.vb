@@ -69,7 +69,7 @@ Partial Class Radiology_UserGroupwiseDashboardSettings
                     dashlist.Add(dash)
                 End If
             Next
-            Dim Output = New Object()
+            Dim Output As Object
             If ViewState("AddType") = "A" Then
                 If dashlist.Count = 0 Then
                     _genFun.RunScript(Me, "ShowError('Warning','Please Select an Item to continue')", False)
