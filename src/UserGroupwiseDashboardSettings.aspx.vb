@@ -1,11 +1,8 @@
 Imports System.Data
 Imports System.Web
-Imports System.Web.UI.Page
 Imports System.Web.UI.HtmlControls
 Imports Cylaza.Mediware.CAS.Domain
 Imports Cylaza.Mediware.CAS.Core
-Imports System.Net.WebUtility
-Imports System.Exception
 Partial Class Radiology_UserGroupwiseDashboardSettings
     Inherits System.Web.UI.Page
     Dim _genFun As New GenFunction
